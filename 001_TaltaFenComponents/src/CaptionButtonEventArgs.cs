@@ -1,0 +1,25 @@
+using System;
+
+namespace TaltaFen.Components
+{
+	/// <summary>
+	/// Stellt Daten für das <see cref="CaptionButtonPlus.CaptionButtonClick">CaptionButtonClick</see>-Ereignis bereit.
+	/// </summary>
+	public class CaptionButtonEventArgs : EventArgs
+	{
+		private int i_Index;
+
+		internal CaptionButtonEventArgs(int index)
+		{
+			i_Index = index;
+		}
+
+		/// <summary>
+		/// Gibt die Position der angeklickten Schaltfläche in ihrer <see cref="CaptionButtonPlus" /> an.
+		/// </summary>
+		public int Index
+		{
+			get { return i_Index; }
+		}
+	}
+}
