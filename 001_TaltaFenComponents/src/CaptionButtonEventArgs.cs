@@ -9,7 +9,10 @@ namespace TaltaFen.Components
 	{
 		private int i_Index;
 
-		internal CaptionButtonEventArgs(int index)
+		/// <summary>
+		/// Initialisiert eine neue Instanz für die Schaltfläche an der Position <paramref name="index" />.
+		/// </summary>
+		public CaptionButtonEventArgs(int index)
 		{
 			i_Index = index;
 		}

@@ -301,23 +301,23 @@ Partial Friend Class NetCon
             For j = 1 To bytAnzahlGruppe
                 For k = 1 To bytAnzahlProfil
                     ' The lookup is by position. Under Interfaces, entry bytInterface-1 has its
-                    ' groups in child 2. Each group has its name in child 0 and its profiles in
+                    ' groups in child 1. Each group has its name in child 0 and its profiles in
                     ' child 1. Each profile has its name in child 0, then the IP, mask, gateway
                     ' and DNS in children 1 to 4. Inserting any node, including an XML comment,
                     ' shifts these indices. And does not short-circuit, so all four lookups run
                     ' every time.
                     If Label1.Text = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
-                    (2).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(1).ChildNodes(0).Value And _
+                    (1).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(1).ChildNodes(0).Value And _
                     Label3.Text = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
-                    (2).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(2).ChildNodes(0).Value And _
+                    (1).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(2).ChildNodes(0).Value And _
                     Label6.Text = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
-                    (2).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(3).ChildNodes(0).Value And _
+                    (1).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(3).ChildNodes(0).Value And _
                     Label8.Text = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
-                    (2).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(4).ChildNodes(0).Value Then
+                    (1).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(4).ChildNodes(0).Value Then
                         Label10.Text = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
-                        (2).ChildNodes(j - 1).ChildNodes(0).Value
+                        (1).ChildNodes(j - 1).ChildNodes(0).Value
                         Label13.Text = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
-                        (2).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(0).Value
+                        (1).ChildNodes(j - 1).ChildNodes(1).ChildNodes(k - 1).ChildNodes(0).Value
                         PollTimer.Interval = 5000
                         ' The first matching profile wins and skips the DHCP and no-profile
                         ' handling.

@@ -243,7 +243,7 @@ Partial Class NetCon
 		End If
 	End Sub
 
-	Public Sub Me_StartupNextInstance(ByVal sender As Object) Handles Me.StartupNextInstance
+	Public Sub Me_StartupNextInstance(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
 		' A second launch activates the window of this running process instead.
 		TaskID = GetCurrentProcessId()
 		AppActivate(TaskID)

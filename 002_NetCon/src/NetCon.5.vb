@@ -3,14 +3,11 @@ Imports System.Xml
 Partial Friend Class NetCon
 	Inherits System.Windows.Forms.Form
 
-    Private resstring, strCurDir, strDNS, strDNS2, strGW, _
-    strInterface, strIP, strMask As String
+    Private resstring As String
 
-    Private bytAnzahlGruppe, bytAnzahlInterface, bytGruppe, _
-    bytInterface, bytIPError, bytSprache, bytProfile As Byte
+    Private bytAnzahlGruppe As Byte
 
-    Private xmlEl1, xmlEl2, xmlEl2U1, xmlEl2UU1, xmlEl2UUU1, _
-     xmlEl2UUUU1, xmlEl2UUUUU1, xmlEl2UUUUUU1 As XmlElement
+    Private xmlEl1 As XmlElement
 
 #Region " Event Handlers "
 

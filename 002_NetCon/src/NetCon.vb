@@ -100,6 +100,7 @@ Imports System
         ' The base form has to be constructed before InitializeComponent adds controls to it.
         MyBase.New()
         InitializeComponent()
+        AddHandler My.Application.StartupNextInstance, Sub(sender, e) RaiseEvent StartupNextInstance(sender, e)
     End Sub
 
 #Region " IM-Regions "
