@@ -1,0 +1,29 @@
+Public Class StartTests
+
+    <Fact>
+    Public Sub FrischerStartSchreibtStandardUndZeigtDreiAdapter()
+        Dim form As New Global.NetCon.NetCon
+        Dim hoehe As Integer = form.Height
+        form.Dispose()
+        form = Starten()
+        Try
+            Dim einstellungen = Xml("Settings.xml")
+            Assert.Equal(10, einstellungen.SelectNodes("/NetCon/Interfaces/Interface").Count)
+            Assert.Equal(10, einstellungen.SelectNodes("//Gruppe[text()='Gruppe 1']").Count)
+            Assert.Equal(30, einstellungen.SelectNodes("//Profil").Count)
+            Assert.Equal(150, einstellungen.SelectNodes("//Profil/*[text()='none']").Count)
+            Assert.Equal({"eth0", "wlan0", "usb0", "Interface 4"}, (From n As Xml.XmlNode In einstellungen.SelectNodes("//Interface") Select n.FirstChild.Value).Take(4).ToArray())
+            Assert.Equal("Gruppe 1", form.TreeView1.Nodes(0).Text)
+            Assert.Equal({"Profil 1", "Profil 2", "Profil 3"}, (From n As TreeNode In form.TreeView1.Nodes(0).Nodes Select n.Text).ToArray())
+            Assert.Equal({"eth0", "wlan0", "usb0"}, {form.Option1.Text, form.Option2.Text, form.Option3.Text})
+            Assert.True(form.Option3.Visible)
+            Assert.False(form.Option4.Visible)
+            Assert.Equal(112, hoehe - form.Height)
+            Assert.Equal("Netzwerkkarte:", form.Label11.Text)
+            Assert.Equal("IP-Adresse", form.Text14.Text)
+        Finally
+            Beenden(form)
+        End Try
+    End Sub
+
+End Class
