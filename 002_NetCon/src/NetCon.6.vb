@@ -89,6 +89,7 @@ Partial Friend Class NetCon
         bytProfile = 1
         TreeView1.Nodes.Clear()
         GetProfile()
+        TreeView1.ExpandAll()
         CurrentConfig()
     End Sub
 
