@@ -26,4 +26,18 @@ Public Class StartTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ZweiterStartErreichtDasLaufendeFenster()
+        Dim form = Starten()
+        Try
+            Dim erreicht As Boolean = False
+            AddHandler form.StartupNextInstance, Sub(sender, e) erreicht = True
+            GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnStartupNextInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
+                Global.NetCon.My.Application, {New ApplicationServices.StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({}), True)})
+            Assert.True(erreicht)
+        Finally
+            Beenden(form)
+        End Try
+    End Sub
+
 End Class
