@@ -84,7 +84,7 @@ Friend Class WmiDienst
             For Each dns As System.Net.IPAddress In eigenschaften.DnsAddresses
                 If dns.AddressFamily = AddressFamily.InterNetwork Then Wert(element, "DNSServerSearchOrder", dns.ToString())
             Next
-            If element.HasChildNodes Then xml.DocumentElement.AppendChild(element)
+            If element("IPAddress") IsNot Nothing Then xml.DocumentElement.AppendChild(element)
         Next
         xml.Save(datei)
     End Sub
