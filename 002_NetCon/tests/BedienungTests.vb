@@ -97,7 +97,7 @@ Public Class BedienungTests
     Public Sub ProfileEinfuegenKlonenLoeschen()
         Dim form = Starten()
         Try
-            Dim profile = Function() (From n As Xml.XmlNode In Xml("Settings.xml").SelectNodes("//Interface[1]//Gruppe[1]//Profil") Select n.FirstChild.Value).ToArray()
+            Dim profile = Function() Namen("//Interface[1]//Gruppe[1]//Profil")
             form.ProfilEinfügenToolStripMenuItem.PerformClick()
             Assert.Equal({"Profil 1", "Neues Profil", "Profil 2", "Profil 3"}, profile())
             Assert.Equal("Neues Profil", form.Text13.Text)
@@ -123,7 +123,7 @@ Public Class BedienungTests
     Public Sub GruppenEinfuegenUndLoeschen()
         Dim form = Starten()
         Try
-            Dim gruppen = Function() (From n As Xml.XmlNode In Xml("Settings.xml").SelectNodes("//Interface[1]//Gruppe") Select n.FirstChild.Value).ToArray()
+            Dim gruppen = Function() Namen("//Interface[1]//Gruppe")
             form.GruppeEinfügenToolStripMenuItem.PerformClick()
             Assert.Equal({"Gruppe 1", "Neue Gruppe"}, gruppen())
             Assert.Equal("Neue Gruppe", form.TreeView1.Nodes(1).Text)

@@ -12,7 +12,7 @@ Public Class StartTests
             Assert.Equal(10, einstellungen.SelectNodes("//Gruppe[text()='Gruppe 1']").Count)
             Assert.Equal(30, einstellungen.SelectNodes("//Profil").Count)
             Assert.Equal(150, einstellungen.SelectNodes("//Profil/*[text()='none']").Count)
-            Assert.Equal({"eth0", "wlan0", "usb0", "Interface 4"}, (From n As Xml.XmlNode In einstellungen.SelectNodes("//Interface") Select n.FirstChild.Value).Take(4).ToArray())
+            Assert.Equal({"eth0", "wlan0", "usb0", "Interface 4"}, Namen("//Interface").Take(4).ToArray())
             Assert.Equal("Gruppe 1", form.TreeView1.Nodes(0).Text)
             Assert.Equal({"Profil 1", "Profil 2", "Profil 3"}, (From n As TreeNode In form.TreeView1.Nodes(0).Nodes Select n.Text).ToArray())
             Assert.Equal({"eth0", "wlan0", "usb0"}, {form.Option1.Text, form.Option2.Text, form.Option3.Text})

@@ -65,6 +65,13 @@ Module Testumgebung
     End Function
 
     ''' <summary>
+    ''' The names (first text child) of the Settings.xml nodes at the XPath.
+    ''' </summary>
+    Function Namen(ByVal xpath As String) As String()
+        Return (From n As XmlNode In Xml("Settings.xml").SelectNodes(xpath) Select n.FirstChild.Value).ToArray()
+    End Function
+
+    ''' <summary>
     ''' Runs the action and closes the message box it shows; returns that box's text, or Nothing.
     ''' </summary>
     Function Meldung(ByVal aktion As Action) As String
