@@ -280,6 +280,8 @@ Partial Friend Class NetCon
                     ' Errors are skipped from here to the end of the procedure, and that includes
                     ' the XML profile lookups below.
                     On Error Resume Next
+                    ' Join throws on an empty list (DBNull); the cleared entry then shows none.
+                    dnss(0) = ""
                     dnss = Split(Join(oAdapter.DNSServerSearchOrder), " ")
                     If dnss(0) = "" Then
                         Label8.Text = "none"
@@ -296,10 +298,11 @@ Partial Friend Class NetCon
             Next
             ' Laden der aktuellen Config
             xml.Load(strCurDir & "\Settings.xml")
-            ' Every group is scanned for bytAnzahlProfil profiles, so each group needs at least
-            ' that many profiles. The secondary DNS is not part of the comparison.
+            ' Every group is scanned for its own number of profiles. The secondary DNS is not
+            ' part of the comparison.
             For j = 1 To bytAnzahlGruppe
-                For k = 1 To bytAnzahlProfil
+                For k = 1 To xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1).ChildNodes _
+                (1).ChildNodes(j - 1).ChildNodes(1).ChildNodes.Count
                     ' The lookup is by position. Under Interfaces, entry bytInterface-1 has its
                     ' groups in child 1. Each group has its name in child 0 and its profiles in
                     ' child 1. Each profile has its name in child 0, then the IP, mask, gateway

@@ -24,6 +24,8 @@ Public Class BedienungTests
             Assert.Equal("198.51.100.20", form.Label1.Text)
             Assert.Equal("DHCP", form.Label10.Text)
             Assert.Equal("DHCP", form.ProfilToolStripMenuItem.Text)
+            ' wlan0 has no DNS server; eth0's must not stay.
+            Assert.Equal("none", form.Label8.Text)
             ' Without a gateway the DNS lookup is skipped.
             form.Option3.Checked = True
             Assert.Equal({"203.0.113.7", "none", "none"}, {form.Label1.Text, form.Label6.Text, form.Label8.Text})
@@ -76,6 +78,36 @@ Public Class BedienungTests
                          {eth0("IPAddress").InnerText, eth0("IPSubnet").InnerText, eth0("DefaultIPGateway").InnerText, eth0("DNSServerSearchOrder").InnerText})
             Assert.True(Warten(Function() form.Label10.Text = "Gruppe 1" AndAlso form.Label13.Text = "Profil 1"))
             Assert.Equal("Profil ""Gruppe 1 - Profil 1"" aktiv", form.ProfilToolStripMenuItem.Text)
+        Finally
+            Beenden(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AktivesProfilInGruppenVerschiedenerGroesse()
+        Dim form = Starten()
+        Try
+            Dim eth0Waehlen = Sub()
+                                  form.Option1.Checked = False
+                                  form.Option1.Checked = True
+                              End Sub
+            form.GruppeEinfügenToolStripMenuItem.PerformClick()
+            Klicken(form.TreeView1.Nodes(0).Nodes(2))
+            form.ProfilKlonenToolStripMenuItem.PerformClick()
+            ' Gruppe 1, selected, holds four profiles and Neue Gruppe three; eth0 matches none.
+            eth0Waehlen()
+            Assert.Equal("Kein Profil", form.Label10.Text)
+            ' Neue Gruppe gets five profiles, and eth0's configuration goes into the fifth.
+            Klicken(form.TreeView1.Nodes(1))
+            Klicken(form.TreeView1.Nodes(1).Nodes(2))
+            form.ProfilKlonenToolStripMenuItem.PerformClick()
+            form.ProfilKlonenToolStripMenuItem.PerformClick()
+            Eingeben(form.Text14, "192.0.2.10", form.Text15)
+            Eingeben(form.Text15, "255.255.255.0", form.Text16)
+            Eingeben(form.Text16, "192.0.2.1", form.Text17)
+            Eingeben(form.Text17, "192.0.2.1", form.Text13)
+            eth0Waehlen()
+            Assert.Equal(("Neue Gruppe", "Profil 3"), (form.Label10.Text, form.Label13.Text))
         Finally
             Beenden(form)
         End Try
