@@ -257,6 +257,8 @@ Partial Friend Class NetCon
                         Label10.Text = "DHCP"
                         Label13.Text = ""
                         PollTimer.Interval = 5000
+                    Else
+                        Label10.Text = ""
                     End If
                     ' Join separates entries with a space, so several addresses end up in one
                     ' string. The profile comparison below compares that whole string.

@@ -120,6 +120,9 @@ Public Class BedienungTests
             form.DHCP.PerformClick()
             Assert.Equal(("True", "192.0.2.50"), (Adapter("eth0").GetAttribute("DHCPEnabled"), Adapter("eth0")("IPAddress").InnerText))
             Assert.True(Warten(Function() form.Label10.Text = "DHCP" AndAlso form.Label1.Text = "192.0.2.50"))
+            ' usb0 is static and matches no profile; eth0's DHCP label must not stay.
+            form.Option3.Checked = True
+            Assert.Equal(("Kein Profil", "Kein Profil"), (form.Label10.Text, form.ProfilToolStripMenuItem.Text))
         Finally
             Beenden(form)
         End Try
