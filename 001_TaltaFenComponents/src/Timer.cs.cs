@@ -208,7 +208,8 @@ namespace TaltaFen.Components
 		/// </summary>
 		public void Pause()
 		{
-			if (Enabled && tm_Timer != null)
+			// A second Pause before Resume does nothing, so the first pause's start is kept.
+			if (Enabled && !Paused && tm_Timer != null)
 			{				
 				b_Paused = true;
 				tm_Timer.Stop();

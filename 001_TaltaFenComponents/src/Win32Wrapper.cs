@@ -194,7 +194,9 @@ namespace TaltaFen.Components
 
 		private uint LOWORD(uint l)
 		{
-			return (l&0xffff);
+			// Sign-extended like the high word, so a point left of the screen's origin stays
+			// negative as int.
+			return ((uint)(short)(l&0xffff));
 		}
 
 		private uint HIWORD(uint l)
@@ -293,7 +295,7 @@ namespace TaltaFen.Components
 			IntPtr hrgn;
 			// 1 means the whole frame. Both 0 and 1 give the handler no region, and whatever
 			// region it returns is deleted here. A region passed in by the system is never
-			// deleted.
+			// deleted, but one the handler made in its place is.
 			if ((wparam==1)||(wparam==0))
 			{
 				hrgn=IntPtr.Zero;
@@ -306,6 +308,7 @@ namespace TaltaFen.Components
 			IntPtr dc=GetWindowDC(hwnd);
 			CaptionGetRegionEventArgs ce=new CaptionGetRegionEventArgs(dc,hrgn);
 			OnCaptionGetRegion(ce);
+			freeRegion=freeRegion||(ce.Hrgn!=hrgn);
 			hrgn=ce.Hrgn;
 			// Default frame painting runs first, so the custom paint draws over it.
 			OldWndProc(hwnd,msg,(uint)(hrgn.ToInt32()),0);

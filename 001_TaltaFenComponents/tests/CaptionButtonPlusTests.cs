@@ -26,6 +26,26 @@ namespace TaltaFen.Components.Tests
 			Win32Wrapper.SendMessage(form.Handle, WM_LBUTTONUP, 0, LParam(release.X - window.Left, release.Y - window.Top));
 		}
 
+		/// <summary>
+		/// Scans the caption from the right; the runs of claimed points are the buttons 0, 1, ...
+		/// Returns the x where each run starts.
+		/// </summary>
+		private static List<int> ButtonStarts(Form form, RECT window, int y)
+		{
+			List<int> starts = new List<int>();
+			bool inside = false;
+			for (int x = window.Right - 1; x > window.Left; x--)
+			{
+				bool claimed = Win32Wrapper.SendMessage(form.Handle, WM_NCHITTEST, 0, LParam(x, y)) != 2;
+				if (claimed && !inside)
+				{
+					starts.Add(x);
+				}
+				inside = claimed;
+			}
+			return starts;
+		}
+
 		[Fact]
 		public void ReleaseOverThePressedButtonRaisesItsIndexAndElsewhereNothing()
 		{
@@ -46,19 +66,8 @@ namespace TaltaFen.Components.Tests
 
 				RECT window = new RECT();
 				Assert.True(Win32Wrapper.GetWindowRect(form.Handle, ref window));
-				// Scan the caption from the right; the runs of claimed points are the buttons 0, 1, ...
-				List<int> starts = new List<int>();
 				int y = window.Top + 10;
-				bool inside = false;
-				for (int x = window.Right - 1; x > window.Left; x--)
-				{
-					bool claimed = Win32Wrapper.SendMessage(form.Handle, WM_NCHITTEST, 0, LParam(x, y)) != 2;
-					if (claimed && !inside)
-					{
-						starts.Add(x);
-					}
-					inside = claimed;
-				}
+				List<int> starts = ButtonStarts(form, window, y);
 				Assert.Equal(2, starts.Count);
 				Point second = new Point(starts[1] - 3, y);
 
@@ -67,6 +76,18 @@ namespace TaltaFen.Components.Tests
 
 				Click(form, window, second, new Point(window.Left + 5, window.Top + 100));
 				Assert.Equal(new[] { 1 }, clicked.ToArray());
+
+				// Left of the screen's origin, as on a monitor left of the primary, x is negative.
+				form.Location = new Point(-form.Width - 50, 40);
+				Application.DoEvents();
+				Assert.True(Win32Wrapper.GetWindowRect(form.Handle, ref window));
+				Assert.True(window.Right < 0);
+				y = window.Top + 10;
+				starts = ButtonStarts(form, window, y);
+				Assert.Equal(2, starts.Count);
+				second = new Point(starts[1] - 3, y);
+				Click(form, window, second, second);
+				Assert.Equal(new[] { 1, 1 }, clicked.ToArray());
 			}
 		}
 	}
