@@ -260,9 +260,9 @@ Partial Friend Class NetCon
                     Else
                         Label10.Text = ""
                     End If
-                    ' Join separates entries with a space, so several addresses end up in one
-                    ' string. The profile comparison below compares that whole string.
-                    Label1.Text = Join(oAdapter.IPAddress)
+                    ' Only the first address is kept, as with the mask below: IPv6 addresses
+                    ' follow the IPv4 one, and the profile comparison below takes one address.
+                    Label1.Text = Split(Join(oAdapter.IPAddress), " ")(0)
                     Label3.Text = Join(oAdapter.IPSubnet)
                     ' Only the first subnet entry is kept.
                     If Label3.Text.Contains(" ") Then
@@ -270,7 +270,7 @@ Partial Friend Class NetCon
                         Label3.Text = mask(0)
                     End If
                     If oAdapter.DefaultIPGateway.ToString <> "" Then
-                        Label6.Text = Join(oAdapter.DefaultIPGateway)
+                        Label6.Text = Split(Join(oAdapter.DefaultIPGateway), " ")(0)
                     Else
                         Label6.Text = "none"
                         Label8.Text = "none"
@@ -361,7 +361,8 @@ Partial Friend Class NetCon
             End If
 Label10:
             ' Only a matched profile gets the quoted group and profile text in the menu.
-            If Label10.Text <> "DHCP" And Label10.Text <> strNoProf Then
+            If Label10.Text <> "DHCP" And Label10.Text <> strNoProf And _
+            Label10.Text <> strNoIPCon And Label10.Text <> resWaitDHCP Then
                 ProfilToolStripMenuItem.Text = strProf & """" & Label10.Text & " - " _
                 & Label13.Text & """" & strAktiv
             Else

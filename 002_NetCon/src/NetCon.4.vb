@@ -17,6 +17,9 @@ Partial Class NetCon
 
 		If nicht = True Then Exit Sub
 		GetProfileAktiv = True
+		' The flag is cleared in Finally, so a failed lookup does not leave every later call
+		' returning at once.
+		Try
 
 		' The file is reloaded on every call, so any change must be saved before GetProfile runs
 		' or it is lost.
@@ -51,7 +54,7 @@ Partial Class NetCon
 			If TreeView1.Nodes.Count < bytAnzahlGruppe Then
 				TreeView1.Nodes.Add("")
 			End If
-			TreeView1.Nodes(bytGruppe - 1).ContextMenuStrip = ContextMenuStrip3
+			TreeView1.Nodes(i - 1).ContextMenuStrip = ContextMenuStrip3
 		Next
 		' Surplus nodes are taken from the front. The labels are unaffected because every group
 		' text is rewritten below.
@@ -155,7 +158,9 @@ Partial Class NetCon
 			Text18.ForeColor = Color.Black
 		End If
 
+		Finally
 		GetProfileAktiv = False
+		End Try
 	End Sub
 
 	Private Sub GruppeEinfügenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GruppeEinfügenToolStripMenuItem.Click
@@ -210,9 +215,12 @@ Partial Class NetCon
 		Else
 			xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1)("Gruppen").RemoveChild(xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1)("Gruppen").ChildNodes(bytGruppe - 1))
 			xml.Save(strCurDir & "\Settings.xml")
-			' The selection moves to the previous group. Deleting the first group gives 0, which
-			' GetProfile raises to 1.
+			' The deleted group's node goes with it, so the other nodes keep their own profiles.
+			TreeView1.Nodes(bytGruppe - 1).Remove()
+			' The selection moves to the previous group and its first profile. Deleting the first
+			' group gives 0, which GetProfile raises to 1.
 			bytGruppe = bytGruppe - 1
+			bytProfile = 1
 
 			GetProfile()
 		End If

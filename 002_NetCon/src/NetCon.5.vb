@@ -27,10 +27,11 @@ Partial Friend Class NetCon
         strCurDir = Application.StartupPath
 
         Try
-            ' Any load failure, whether the file is missing or unreadable, falls through to a
-            ' fresh default document, which is then saved over the file.
+            ' A missing file, or one that holds no valid XML, falls through to a fresh default
+            ' document, which is then saved over the file. Any other load failure (a locked or
+            ' unreadable file) is raised, so the stored profiles are not overwritten.
             xml.Load(strCurDir & "\Settings.xml")
-        Catch
+        Catch ex As Exception When Not IO.File.Exists(strCurDir & "\Settings.xml") OrElse TypeOf ex Is XmlException
             xml.LoadXml( _
             "<?xml version=""1.0"" encoding=""ISO-8859-1""?><NetCon/>")
             ' The version is the last five characters of the form caption. Strings.Right returns
@@ -235,6 +236,9 @@ Partial Friend Class NetCon
                     Else
                         i -= 1
                     End If
+                Case Else
+                    ' There are only ten buttons and slots; further adapters get none.
+                    i -= 1
             End Select
         Next oAdapter
         ' The version is rewritten on every start, so a file saved by another build takes the

@@ -159,12 +159,17 @@ Public Class BedienungTests
         Dim form = Starten()
         Try
             Dim gruppen = Function() Namen("//Interface[1]//Gruppe")
+            ' Gruppe 1 gets a fourth profile, which stays selected.
+            Klicken(form.TreeView1.Nodes(0).Nodes(2))
+            form.ProfilKlonenToolStripMenuItem.PerformClick()
             form.GruppeEinfügenToolStripMenuItem.PerformClick()
             Assert.Equal({"Gruppe 1", "Neue Gruppe"}, gruppen())
             Assert.Equal("Neue Gruppe", form.TreeView1.Nodes(1).Text)
             Assert.Equal(3, Xml("Settings.xml").SelectNodes("//Interface[1]//Gruppe[2]//Profil").Count)
             form.GruppeLöschenToolStripMenuItem.PerformClick()
             Assert.Equal({"Neue Gruppe"}, gruppen())
+            ' Neue Gruppe has three profiles; the selection goes to its first.
+            Assert.Equal("Profil 1", form.Text13.Text)
             Assert.Equal("Die letzte Gruppe kann nicht gelöscht werden.", Meldung(Sub() form.GruppeLöschenToolStripMenuItem.PerformClick()))
             Assert.Equal({"Neue Gruppe"}, gruppen())
         Finally
@@ -189,7 +194,8 @@ Public Class BedienungTests
 
     <Fact>
     Public Sub UpdatePruefungOhneGatewayMeldetKeineVerbindung()
-        Dim form = Starten(DreiAdapter.Replace("<DefaultIPGateway>192.0.2.1</DefaultIPGateway>", "").Replace("<DefaultIPGateway>198.51.100.1</DefaultIPGateway>", ""))
+        Dim form = Starten(DreiAdapter.Replace("<DefaultIPGateway>192.0.2.1</DefaultIPGateway>", "").Replace("<DefaultIPGateway>198.51.100.1</DefaultIPGateway>", "") _
+                             .Replace("<DefaultIPGateway>fe80::1</DefaultIPGateway>", ""))
         Try
             Assert.False(form.Button1.Enabled)
             form.CheckBox1.Checked = False

@@ -1,3 +1,5 @@
+Imports System.IO
+
 Public Class StartTests
 
     <Fact>
@@ -21,6 +23,23 @@ Public Class StartTests
             Assert.Equal(112, hoehe - form.Height)
             Assert.Equal("Netzwerkkarte:", form.Label11.Text)
             Assert.Equal("IP-Adresse", form.Text14.Text)
+        Finally
+            Beenden(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GesperrteEinstellungenWerdenNichtUeberschrieben()
+        Dim gespeichert As String = "<NetCon Version=""1.0.0""/>"
+        File.WriteAllText(Datei("Adapters.xml"), DreiAdapter)
+        File.WriteAllText(Datei("Settings.xml"), gespeichert)
+        Dim form As New Global.NetCon.NetCon
+        Try
+            ' Another holder of the file lets writers in but no reader, so loading it fails.
+            Using sperre As New FileStream(Datei("Settings.xml"), FileMode.Open, FileAccess.Read, FileShare.Write)
+                form.Show()
+            End Using
+            Assert.Equal(gespeichert, File.ReadAllText(Datei("Settings.xml")))
         Finally
             Beenden(form)
         End Try

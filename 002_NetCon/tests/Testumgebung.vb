@@ -11,9 +11,13 @@ Imports System.Xml
 ''' </summary>
 Module Testumgebung
 
+    ''' <summary>
+    ''' eth0 has IPv6 beside IPv4, as WMI lists it: the IPv4 entry first.
+    ''' </summary>
     Public Const DreiAdapter As String = "<Adapters>" &
-        "<Adapter Description=""eth0"" IPEnabled=""True"" DHCPEnabled=""False"" Lease=""192.0.2.50""><IPAddress>192.0.2.10</IPAddress>" &
-        "<IPSubnet>255.255.255.0</IPSubnet><DefaultIPGateway>192.0.2.1</DefaultIPGateway><DNSServerSearchOrder>192.0.2.1</DNSServerSearchOrder></Adapter>" &
+        "<Adapter Description=""eth0"" IPEnabled=""True"" DHCPEnabled=""False"" Lease=""192.0.2.50""><IPAddress>192.0.2.10</IPAddress><IPAddress>fe80::10</IPAddress>" &
+        "<IPSubnet>255.255.255.0</IPSubnet><IPSubnet>64</IPSubnet><DefaultIPGateway>192.0.2.1</DefaultIPGateway><DefaultIPGateway>fe80::1</DefaultIPGateway>" &
+        "<DNSServerSearchOrder>192.0.2.1</DNSServerSearchOrder></Adapter>" &
         "<Adapter Description=""wlan0"" IPEnabled=""True"" DHCPEnabled=""True"" Lease=""198.51.100.20""><IPAddress>198.51.100.20</IPAddress>" &
         "<IPSubnet>255.255.255.0</IPSubnet><DefaultIPGateway>198.51.100.1</DefaultIPGateway></Adapter>" &
         "<Adapter Description=""usb0"" IPEnabled=""True"" DHCPEnabled=""False"" Lease=""203.0.113.7""><IPAddress>203.0.113.7</IPAddress>" &
