@@ -326,7 +326,7 @@ Partial Friend Class NetCon
                         PollTimer.Interval = 5000
                         ' The first matching profile wins and skips the DHCP and no-profile
                         ' handling.
-                        GoTo Label10
+                        GoTo ProfilMenue
                     End If
                 Next k
             Next j
@@ -359,7 +359,7 @@ Partial Friend Class NetCon
                     End If
                 End If
             End If
-Label10:
+ProfilMenue:
             ' Only a matched profile gets the quoted group and profile text in the menu.
             If Label10.Text <> "DHCP" And Label10.Text <> strNoProf And _
             Label10.Text <> strNoIPCon And Label10.Text <> resWaitDHCP Then

@@ -80,7 +80,7 @@ Partial Friend Class NetCon
     Handles Option1.CheckedChanged, Option2.CheckedChanged, Option3.CheckedChanged, Option4.CheckedChanged, _
     Option5.CheckedChanged, Option6.CheckedChanged, Option7.CheckedChanged, Option8.CheckedChanged, _
     Option9.CheckedChanged, Option10.CheckedChanged
-        If nicht = True OrElse eventSender.Checked = False Then Exit Sub
+        If booLaden = True OrElse eventSender.Checked = False Then Exit Sub
         bytInterface = CByte(Mid(eventSender.Name, 7))
         strInterface = eventSender.Text
         SchnittstelleToolStripMenuItem.Text = strInterface
@@ -112,7 +112,7 @@ Partial Friend Class NetCon
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles RadioButton1.CheckedChanged, RadioButton2.CheckedChanged
         ' GetProfile and Sprache set these buttons themselves; that must not switch again.
-        If GetSpracheAktiv OrElse GetProfileAktiv OrElse nicht OrElse sender.Checked = False Then Exit Sub
+        If GetSpracheAktiv OrElse GetProfileAktiv OrElse booLaden OrElse sender.Checked = False Then Exit Sub
         If sender Is RadioButton2 Then bytSprache = 1 Else bytSprache = 0
         If bytSprache = bytSpracheAlt Then Exit Sub
         GetSpracheAktiv = True
@@ -233,14 +233,14 @@ Partial Friend Class NetCon
 
     Private Sub ProfilEinfügenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles ProfilEinfügenToolStripMenuItem.Click
-        xmlEl2UUUUU1 = xml.CreateElement("Profil")
-        xmlEl2UUUUU1.AppendChild(xml.CreateTextNode(resNewProf))
+        xmlProfil = xml.CreateElement("Profil")
+        xmlProfil.AppendChild(xml.CreateTextNode(resNewProf))
         For Each strFeld As String In New String() {"IP", "Mask", "GW", "DNS", "DNS2"}
-            xmlEl2UUUUUU1 = xml.CreateElement(strFeld)
-            xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
-            xmlEl2UUUUUU1.AppendChild(xml.CreateTextNode("none"))
+            xmlFeld = xml.CreateElement(strFeld)
+            xmlProfil.AppendChild(xmlFeld)
+            xmlFeld.AppendChild(xml.CreateTextNode("none"))
         Next
-        ProfilHinzufügen(xmlEl2UUUUU1)
+        ProfilHinzufügen(xmlProfil)
     End Sub
 
     Private Sub ProfilKlonenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _

@@ -7,7 +7,7 @@ Partial Friend Class NetCon
 
     Private bytAnzahlGruppe As Byte
 
-    Private xmlEl1 As XmlElement
+    Private xmlSettings As XmlElement
 
 #Region " Event Handlers "
 
@@ -37,65 +37,65 @@ Partial Friend Class NetCon
             ' The version is the last five characters of the form caption. Strings.Right returns
             ' the whole caption if it is shorter.
             xml.DocumentElement.SetAttribute("Version", Strings.Right(Me.Text, 5))
-            xmlEl1 = xml.CreateElement("Settings")
-            xml.DocumentElement.AppendChild(xmlEl1)
-            xmlEl1.SetAttribute("AutoUpdate", "true")
+            xmlSettings = xml.CreateElement("Settings")
+            xml.DocumentElement.AppendChild(xmlSettings)
+            xmlSettings.SetAttribute("AutoUpdate", "true")
 
-            xmlEl1.SetAttribute("Sprache", "deutsch")
+            xmlSettings.SetAttribute("Sprache", "deutsch")
             bytSprache = 0
 
-            xmlEl2 = xml.CreateElement("Interfaces")
-            xml.DocumentElement.AppendChild(xmlEl2)
+            xmlInterfaces = xml.CreateElement("Interfaces")
+            xml.DocumentElement.AppendChild(xmlInterfaces)
 
             ' This creates ten Interface slots, one per option button. Each has one group "Gruppe
             ' 1" with three profiles, and each profile holds five fields set to "none".
             For i = 1 To 10
-                xmlEl2U1 = xml.CreateElement("Interface")
-                xmlEl2.AppendChild(xmlEl2U1)
+                xmlInterface = xml.CreateElement("Interface")
+                xmlInterfaces.AppendChild(xmlInterface)
                 xmlText = xml.CreateTextNode("Interface " & i)
-                xmlEl2U1.AppendChild(xmlText)
+                xmlInterface.AppendChild(xmlText)
 
-                xmlEl2UU1 = xml.CreateElement("Gruppen")
-                xmlEl2U1.AppendChild(xmlEl2UU1)
+                xmlGruppen = xml.CreateElement("Gruppen")
+                xmlInterface.AppendChild(xmlGruppen)
 
-                xmlEl2UUU1 = xml.CreateElement("Gruppe")
-                xmlEl2UU1.AppendChild(xmlEl2UUU1)
+                xmlGruppe = xml.CreateElement("Gruppe")
+                xmlGruppen.AppendChild(xmlGruppe)
                 xmlText = xml.CreateTextNode("Gruppe 1")
-                xmlEl2UUU1.AppendChild(xmlText)
+                xmlGruppe.AppendChild(xmlText)
 
-                xmlEl2UUUU1 = xml.CreateElement("Profile")
-                xmlEl2UUU1.AppendChild(xmlEl2UUUU1)
+                xmlProfile = xml.CreateElement("Profile")
+                xmlGruppe.AppendChild(xmlProfile)
 
                 For j = 1 To 3
-                    xmlEl2UUUUU1 = xml.CreateElement("Profil")
-                    xmlEl2UUUU1.AppendChild(xmlEl2UUUUU1)
+                    xmlProfil = xml.CreateElement("Profil")
+                    xmlProfile.AppendChild(xmlProfil)
                     xmlText = xml.CreateTextNode("Profil " & j)
-                    xmlEl2UUUUU1.AppendChild(xmlText)
+                    xmlProfil.AppendChild(xmlText)
 
-                    xmlEl2UUUUUU1 = xml.CreateElement("IP")
-                    xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+                    xmlFeld = xml.CreateElement("IP")
+                    xmlProfil.AppendChild(xmlFeld)
                     xmlText = xml.CreateTextNode("none")
-                    xmlEl2UUUUUU1.AppendChild(xmlText)
+                    xmlFeld.AppendChild(xmlText)
 
-                    xmlEl2UUUUUU1 = xml.CreateElement("Mask")
-                    xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+                    xmlFeld = xml.CreateElement("Mask")
+                    xmlProfil.AppendChild(xmlFeld)
                     xmlText = xml.CreateTextNode("none")
-                    xmlEl2UUUUUU1.AppendChild(xmlText)
+                    xmlFeld.AppendChild(xmlText)
 
-                    xmlEl2UUUUUU1 = xml.CreateElement("GW")
-                    xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+                    xmlFeld = xml.CreateElement("GW")
+                    xmlProfil.AppendChild(xmlFeld)
                     xmlText = xml.CreateTextNode("none")
-                    xmlEl2UUUUUU1.AppendChild(xmlText)
+                    xmlFeld.AppendChild(xmlText)
 
-                    xmlEl2UUUUUU1 = xml.CreateElement("DNS")
-                    xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+                    xmlFeld = xml.CreateElement("DNS")
+                    xmlProfil.AppendChild(xmlFeld)
                     xmlText = xml.CreateTextNode("none")
-                    xmlEl2UUUUUU1.AppendChild(xmlText)
+                    xmlFeld.AppendChild(xmlText)
 
-                    xmlEl2UUUUUU1 = xml.CreateElement("DNS2")
-                    xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+                    xmlFeld = xml.CreateElement("DNS2")
+                    xmlProfil.AppendChild(xmlFeld)
                     xmlText = xml.CreateTextNode("none")
-                    xmlEl2UUUUUU1.AppendChild(xmlText)
+                    xmlFeld.AppendChild(xmlText)
                 Next
             Next
             xml.Save(strCurDir & "\Settings.xml")
@@ -104,8 +104,8 @@ Partial Friend Class NetCon
         oAdapters = GetObject("winmgmts:").execquery( _
         "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True")
 
-        xmlEl1 = xml.DocumentElement.Item("Settings")
-        If xmlEl1.GetAttribute("AutoUpdate") = "true" Then
+        xmlSettings = xml.DocumentElement.Item("Settings")
+        If xmlSettings.GetAttribute("AutoUpdate") = "true" Then
             CheckBox1.Checked = True
         Else
             UpdateTimer.Enabled = False
@@ -116,7 +116,7 @@ Partial Friend Class NetCon
         bytProfile = 1
         bytGruppe = 1
 
-        nicht = True
+        booLaden = True
 
         Option1.Select()
 
@@ -249,8 +249,8 @@ Partial Friend Class NetCon
         bytAnzahlInterface = i
         strInterface = Option1.Text
 
-        ' nicht is True only while the adapter list is being set up here.
-        nicht = False
+        ' booLaden is True only while the adapter list is being set up here.
+        booLaden = False
 
         ' Any language value other than "english", including a missing attribute, leaves German
         ' (0).

@@ -15,7 +15,7 @@ Partial Class NetCon
 			Exit Sub
 		End If
 
-		If nicht = True Then Exit Sub
+		If booLaden = True Then Exit Sub
 		GetProfileAktiv = True
 		' The flag is cleared in Finally, so a failed lookup does not leave every later call
 		' returning at once.
@@ -164,41 +164,41 @@ Partial Class NetCon
 	End Sub
 
 	Private Sub GruppeEinfügenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GruppeEinfügenToolStripMenuItem.Click
-		xmlEl2UU1 = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1)("Gruppen")
-		xmlEl2UUU1 = xml.CreateElement("Gruppe")
+		xmlGruppen = xml.DocumentElement("Interfaces").ChildNodes(bytInterface - 1)("Gruppen")
+		xmlGruppe = xml.CreateElement("Gruppe")
 		' The new group goes directly after the selected one.
-		xmlEl2UU1.InsertAfter(xmlEl2UUU1, xmlEl2UU1.ChildNodes(bytGruppe - 1))
+		xmlGruppen.InsertAfter(xmlGruppe, xmlGruppen.ChildNodes(bytGruppe - 1))
 		xmlText = xml.CreateTextNode(resNewGroup)
-		xmlEl2UUU1.AppendChild(xmlText)
+		xmlGruppe.AppendChild(xmlText)
 
-		xmlEl2UUUU1 = xml.CreateElement("Profile")
-		xmlEl2UUU1.AppendChild(xmlEl2UUUU1)
+		xmlProfile = xml.CreateElement("Profile")
+		xmlGruppe.AppendChild(xmlProfile)
 		' Each new group gets three profiles, all with "none" in every field.
 		For j = 1 To 3  'Anzahl der Profile
-			xmlEl2UUUUU1 = xml.CreateElement("Profil")
-			xmlEl2UUUU1.AppendChild(xmlEl2UUUUU1)
+			xmlProfil = xml.CreateElement("Profil")
+			xmlProfile.AppendChild(xmlProfil)
 			xmlText = xml.CreateTextNode(strProf & j)
-			xmlEl2UUUUU1.AppendChild(xmlText)
-			xmlEl2UUUUUU1 = xml.CreateElement("IP")
-			xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+			xmlProfil.AppendChild(xmlText)
+			xmlFeld = xml.CreateElement("IP")
+			xmlProfil.AppendChild(xmlFeld)
 			xmlText = xml.CreateTextNode("none")
-			xmlEl2UUUUUU1.AppendChild(xmlText)
-			xmlEl2UUUUUU1 = xml.CreateElement("Mask")
-			xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+			xmlFeld.AppendChild(xmlText)
+			xmlFeld = xml.CreateElement("Mask")
+			xmlProfil.AppendChild(xmlFeld)
 			xmlText = xml.CreateTextNode("none")
-			xmlEl2UUUUUU1.AppendChild(xmlText)
-			xmlEl2UUUUUU1 = xml.CreateElement("GW")
-			xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+			xmlFeld.AppendChild(xmlText)
+			xmlFeld = xml.CreateElement("GW")
+			xmlProfil.AppendChild(xmlFeld)
 			xmlText = xml.CreateTextNode("none")
-			xmlEl2UUUUUU1.AppendChild(xmlText)
-			xmlEl2UUUUUU1 = xml.CreateElement("DNS")
-			xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+			xmlFeld.AppendChild(xmlText)
+			xmlFeld = xml.CreateElement("DNS")
+			xmlProfil.AppendChild(xmlFeld)
 			xmlText = xml.CreateTextNode("none")
-			xmlEl2UUUUUU1.AppendChild(xmlText)
-			xmlEl2UUUUUU1 = xml.CreateElement("DNS2")
-			xmlEl2UUUUU1.AppendChild(xmlEl2UUUUUU1)
+			xmlFeld.AppendChild(xmlText)
+			xmlFeld = xml.CreateElement("DNS2")
+			xmlProfil.AppendChild(xmlFeld)
 			xmlText = xml.CreateTextNode("none")
-			xmlEl2UUUUUU1.AppendChild(xmlText)
+			xmlFeld.AppendChild(xmlText)
 		Next
 
 

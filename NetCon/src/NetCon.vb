@@ -196,18 +196,18 @@ Imports System
     ''' One document per form instance, shared by every method that reads or writes it.
     ''' </summary>
     Dim xml As New XmlDocument
-    Dim xmlEl2 As XmlElement
-    Dim xmlEl2U1 As XmlElement
-    Dim xmlEl2UU1 As XmlElement
-    Dim xmlEl2UUU1 As XmlElement
-    Dim xmlEl2UUUU1 As XmlElement
-    Dim xmlEl2UUUUU1 As XmlElement
-    Dim xmlEl2UUUUUU1 As XmlElement
+    Dim xmlInterfaces As XmlElement
+    Dim xmlInterface As XmlElement
+    Dim xmlGruppen As XmlElement
+    Dim xmlGruppe As XmlElement
+    Dim xmlProfile As XmlElement
+    Dim xmlProfil As XmlElement
+    Dim xmlFeld As XmlElement
     Dim xmlText As XmlText
 
     Dim fileReader As String
 
-    Dim nicht As Boolean
+    Dim booLaden As Boolean
     Dim contr As Control
 
 #End Region
