@@ -1,8 +1,3 @@
-Imports System.Net.NetworkInformation.NetworkInterface
-Imports System.Diagnostics.BooleanSwitch
-Imports Microsoft.Win32
-Imports System.Xml
-
 Partial Friend Class NetCon
     Inherits System.Windows.Forms.Form
 

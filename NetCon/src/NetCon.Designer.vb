@@ -1,5 +1,3 @@
-Imports TaltaFen.Components
-
 Partial Friend Class NetCon
     Inherits System.Windows.Forms.Form
 

@@ -1,10 +1,3 @@
-Imports System.Security.Permissions
-Imports Microsoft.Win32
-Imports System.Drawing.Drawing2D
-Imports TaltaFen.Components
-Imports System.Xml
-
-
 Partial Class NetCon
     Inherits System.Windows.Forms.Form
 

@@ -1,15 +1,5 @@
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports System.Runtime.InteropServices
 Imports System.Xml
-Imports System.Net.Mail
-Imports System.Security.Cryptography
-Imports Microsoft.Win32
-Imports TaltaFen
-Imports TaltaFen.Components
-Imports System.Net.Dns
-Imports System.Net.Sockets
-Imports System.ComponentModel
-Imports System
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Friend Class NetCon
 
