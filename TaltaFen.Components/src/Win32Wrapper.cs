@@ -26,7 +26,7 @@ namespace TaltaFen.Components
 			}
 		}
 
-		private int HITTESTRESULT=0;
+		private int hitTestResult=0;
 		private bool disposed=false;
 		private bool captured=false;
 
@@ -208,7 +208,7 @@ namespace TaltaFen.Components
 
 		public void SetHitTestResult(int result)
 		{
-			HITTESTRESULT=result;
+			hitTestResult=result;
 		}
 
 		/// <summary>
@@ -280,7 +280,7 @@ namespace TaltaFen.Components
 	  
 		private int _NCActivate(IntPtr hwnd, uint msg, uint wparam, uint lparam)
 		{
-			OnCaptionActivate(new CaptionActivateEventArgs(!(wparam==0)));
+			OnCaptionActivate(new CaptionActivateEventArgs(wparam!=0));
 			return Caption_Wrapper(hwnd,msg,wparam,lparam);
 		}
 	  
@@ -325,12 +325,11 @@ namespace TaltaFen.Components
 		{
 			// A stored result of 0 accepts any hit-test code. Otherwise only a press on the code
 			// set by SetHitTestResult is offered.
-			if (((wparam)==(uint)HITTESTRESULT)||(HITTESTRESULT==0))
+			if (wparam==(uint)hitTestResult||hitTestResult==0)
 			{
 				// Non-client messages carry screen coordinates, so unlike mouse move and button up
 				// no conversion is needed.
-				POINT p=new POINT((int)LOWORD(lparam),(int)HIWORD(lparam));
-				CaptionMouseEventArgs e=new CaptionMouseEventArgs(new Point(p.X,p.Y),
+				CaptionMouseEventArgs e=new CaptionMouseEventArgs(new Point((int)LOWORD(lparam),(int)HIWORD(lparam)),
 					System.Windows.Forms.MouseButtons.Left);
 				OnCaptionMouseButtonDown(e);
 				if (e.Handled)
@@ -369,13 +368,12 @@ namespace TaltaFen.Components
 	   
 		private int _NCHitTest(IntPtr hwnd, uint msg, uint wparam, uint lparam)
 		{
-			POINT p=new POINT((int)LOWORD(lparam),(int)HIWORD(lparam));
 			// Only points the default procedure classifies as HTCAPTION are offered to the
 			// handler. It may replace the result by setting Handled.
 			int res=OldWndProc(hwnd,msg,wparam,lparam);
 			if (res==HTCAPTION)
 			{
-				CaptionHitTestEventArgs e=new CaptionHitTestEventArgs(new Point(p.X,p.Y));
+				CaptionHitTestEventArgs e=new CaptionHitTestEventArgs(new Point((int)LOWORD(lparam),(int)HIWORD(lparam)));
 				OnCaptionHitTest(e);
 				if (e.Handled) 
 				{
