@@ -56,7 +56,8 @@ namespace TaltaFen.Components.Tests
 
 				sinceResume.Start();
 				timer.Resume();
-				Assert.True(WaitFor(() => timer.TicksCount == 1, 3000));
+				// TicksCount goes up before Tick is raised, so the wait is for the handler itself.
+				Assert.True(WaitFor(() => Interlocked.Read(ref firstTick) >= 0, 3000));
 				// The rest of the interval is about 500 ms, far less than the full 1500.
 				Assert.InRange(firstTick, 250, 1200);
 			}
