@@ -110,8 +110,7 @@ Partial Friend Class NetCon
 
     Private Sub butHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles butHelp.Click
-        strHilfe = strCurDir & "\NetCon.chm"
-        Process.Start(strHilfe)
+        Process.Start(strCurDir & "\NetCon.chm")
     End Sub
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -131,10 +130,9 @@ Partial Friend Class NetCon
                 ' A failed ping within 1000 ms is treated like no connection, even when a gateway
                 ' exists.
                 If My.Computer.Network.Ping("www.netconsite.example", 1000) Then
-                    webaddr = New System.Uri("http://www.netconsite.example/netcon/versions.txt")
                     ' Navigate returns at once, and the version file arrives later through
                     ' WebBrowser1.
-                    WebBrowser1.Navigate(webaddr)
+                    WebBrowser1.Navigate(New System.Uri("http://www.netconsite.example/netcon/versions.txt"))
                 Else
                     UpdateTimer.Enabled = False
                     MsgBox(resNoConn)
@@ -215,8 +213,7 @@ Partial Friend Class NetCon
                 Next
                 If booKeinAdapter = False Then
                     If My.Computer.Network.Ping("www.netconsite.example", 1000) Then
-                        webaddr = New System.Uri("http://www.netconsite.example/netcon/versions.txt")
-                        WebBrowser1.Navigate(webaddr)
+                        WebBrowser1.Navigate(New System.Uri("http://www.netconsite.example/netcon/versions.txt"))
                     Else
                         ' If the ping fails, the timer is switched off even though the box stays
                         ' checked.

@@ -246,8 +246,7 @@ Partial Class NetCon
 
 	Public Sub Me_StartupNextInstance(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
 		' A second launch activates the window of this running process instead.
-		TaskID = GetCurrentProcessId()
-		AppActivate(TaskID)
+		AppActivate(GetCurrentProcessId())
 	End Sub
 
 End Class

@@ -134,7 +134,6 @@ Imports System.Xml
     Dim strDNS2 As String
     Dim strGruppe As String
     Dim strGW As String
-    Dim strHilfe As String
     Dim strInterface As String
     Dim strIP As String
     Dim strLastGroup As String
@@ -147,7 +146,6 @@ Imports System.Xml
     Dim strProf As String
     Dim strProfil3 As String
     Dim strWrongAddr As String
-    Dim TaskID As Integer
 
     Dim bytAnzahlInterface As Byte
     Dim bytAnzahlProfil As Byte
@@ -169,7 +167,6 @@ Imports System.Xml
     ''' </summary>
     Dim oAdapter As Object
     Dim oAdapters As Object
-    Dim webaddr As Uri
 
     Dim GetProfileAktiv As Boolean = False
     Dim GetSpracheAktiv As Boolean = False
