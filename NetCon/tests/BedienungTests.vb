@@ -1,7 +1,7 @@
 Imports System.Drawing
 
 ''' <summary>
-''' The jobs of the NetCon window, each through the form's own controls.
+''' What the NetCon window does, each through the form's own controls.
 ''' </summary>
 Public Class BedienungTests
 
