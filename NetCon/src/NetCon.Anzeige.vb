@@ -170,6 +170,7 @@ Partial Friend Class NetCon
                     Text16_Leave(0, System.EventArgs.Empty)
                     Text17_Leave(0, System.EventArgs.Empty)
                     Text18_Leave(0, System.EventArgs.Empty)
+                    NotifyIcon1.Visible = False
                     End
                 End If
             Case 1
